@@ -315,7 +315,7 @@ Public Class FrmKISETU_GET
         mstrSQL_Main += " SELECT "
         mstrSQL_Main += "        NVL(SUB       ,0  ) AS SUB "
         mstrSQL_Main += "       ,NVL(NM        ,' ') AS NM "
-        mstrSQL_Main += "   FROM SNAME"
+        mstrSQL_Main += "   FROM SNAME A"
         mstrSQL_Main += " WHERE KAISYA = " & mintInKaisya
         ' Only MAIN 3 rows of the shared name table are listed. KAISYA comes from the caller, and
         ' NVL turns a null SUB into 0 and a null NM into a space.
@@ -464,7 +464,7 @@ Public Class FrmKISETU_GET
         End If
         'WHERE句作成
         If mintSearchMode = 1 Then          'コード検索の場合
-            mstrSQL_Where = " AND A.KIKAK  LIKE '" & mstrSearch1.Replace("'", "''") & "'   "
+            mstrSQL_Where = " AND A.SUB  LIKE '" & mstrSearch1.Replace("'", "''") & "'   "
         Else                              '名称検索の場合
             mstrSQL_Where = " AND A.NM  LIKE  '" & mstrSearch2.Replace("'", "''") & "' "
         End If

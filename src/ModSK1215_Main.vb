@@ -102,10 +102,10 @@ Module ModSK1215_Main
     Public mint処理区分 As Integer
 
     'モード定数
-    Public Const フリー As Integer = 0
-    Public Const 新規 As Integer = 1
-    Public Const 変更 As Integer = 2
-    Public Const 削除 As Integer = 3
+    Public Const gintフリー処理 As Integer = 0
+    Public Const gint新規処理 As Integer = 1
+    Public Const gint変更処理 As Integer = 2
+    Public Const gint削除処理 As Integer = 3
     Public Const 出力 As Integer = 4
     Public Const 印字 As Integer = 5
     Public Const 設定 As Integer = 6
@@ -186,7 +186,7 @@ Module ModSK1215_Main
 
     '画面用オブジェクト
     Public gFrm集計明細 As New Frm集計明細.mFrm集計明細        ' 集計明細
-    Public gFrm季節選択 As New Frm季節選択.mFrm季節選択
+    Public gFrm季節選択 As New FrmKISETU_GET
 
     'GRAPE計画明細画面参照用オブジェクトの宣言.
     Public gfrmYOSAN_Dsp As New frmMate2_YOSAN_Out.mFrmMate2YOSAN_OUT
