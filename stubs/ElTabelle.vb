@@ -203,9 +203,9 @@ Namespace GrapeCity.Win.ElTabelle
 
     End Class
 
+    ' The designer's ISupportInitialize cast uses the DataGridView's own implementation.
     Public Class MultiRowSheet
         Inherits DataGridView
-        ' The designer's ISupportInitialize cast uses the DataGridView's own implementation.
 
         Public Event LeaveCell(ByVal sender As Object, ByVal e As MLeaveCellEventArgs)
         Public Event MRowInserted(ByVal sender As Object, ByVal e As MRowInsertedEventArgs)
@@ -236,7 +236,6 @@ Namespace GrapeCity.Win.ElTabelle
             mobjRowHeaders = New RowHeaders(Me)
             Me.AllowUserToAddRows = False
             Me.AllowUserToDeleteRows = False
-            Me.ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
         End Sub
 
         Public Property Data As TemplateData
