@@ -27,6 +27,7 @@ Friend Module modTestHelper
         IO.Directory.CreateDirectory(IO.Path.Combine(gstrDir, "DB"))
         IO.Directory.CreateDirectory(IO.Path.Combine(gstrDir, "INI"))
         IO.File.Copy(IO.Path.Combine(mstrBuilt, "INI", "SK1215_予算ﾏｽﾀﾒﾝﾃ.xml"), IO.Path.Combine(gstrDir, "INI", "SK1215_予算ﾏｽﾀﾒﾝﾃ.xml"), True)
+        Microsoft.Data.Sqlite.SqliteConnection.ClearAllPools()
         If IO.File.Exists(wstrDB) Then IO.File.Delete(wstrDB)
         fncSQL(IO.File.ReadAllText(IO.Path.Combine(mstrBuilt, "DB", "schema.sql")) & c_Masters & strRows)
         Dim wobjSet As New clsCommDB.cls初期設定 With {.Xml担当者 = "00001", .Xmlオラクル = "DB/test.db", .XmlLOG_PATH = "LOG"}
@@ -67,7 +68,7 @@ Friend Module modTestHelper
     End Sub
 
     ''' <summary>
-    ''' Runs main. Each step runs on a timer tick once the main screen (or a message box before it)
+    ''' Runs main. Each step runs after a timer tick once the main screen (or a message box before it)
     ''' is up; a step that opens a dialog is followed by the step that answers it. When the steps
     ''' are done, or one fails, every open window is closed so that main returns.
     ''' </summary>
@@ -88,11 +89,17 @@ Friend Module modTestHelper
                     Next
                     Exit Sub
                 End If
-                Try
-                    wQueue.Dequeue()()
-                Catch ex As Exception
-                    wErr = ex
-                End Try
+                ' Posted, not run in the tick: the timer does not tick again while its handler runs,
+                ' and the step may open a dialog that a later step answers.
+                Dim wStep As Action = wQueue.Dequeue()
+                Application.OpenForms(0).BeginInvoke(
+                    Sub()
+                        Try
+                            wStep()
+                        Catch ex As Exception
+                            If wErr Is Nothing Then wErr = ex
+                        End Try
+                    End Sub)
             End Sub
         subNewObjects()
         wTimer.Start()
