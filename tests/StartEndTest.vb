@@ -18,4 +18,16 @@ Public Class StartEndTest
         Assert.Contains("<XmlCSV_WRITE_PATHLast>NEW</XmlCSV_WRITE_PATHLast>", wstrXml)
     End Sub
 
+    <Fact>
+    Public Sub NoSettingsOrNoDatabaseEndsWithItsMessage()
+        Dim wstrMsg As String = Nothing
+        subPrepare(subSet:=Sub(s) s.Xmlオラクル = "DB/none.db")
+        subRunMain(Sub() wstrMsg = fncAnswer())
+        Assert.Equal("データベースに接続できませんでした。強制終了します。", wstrMsg)
+        IO.File.Delete(gstrSettings)
+        subRunMain(Sub() wstrMsg = fncAnswer())
+        Assert.Equal("プログラム開始できませんでした。強制終了します。", wstrMsg)
+        Assert.False(IO.File.Exists(IO.Path.Combine(gstrDir, "DB", "none.db")))
+    End Sub
+
 End Class
