@@ -28,9 +28,7 @@ Namespace clsBUMON
             Dim wdtb As DataTable
             Dim wintI As Integer
 
-            wdtb = fncDB_Table(mcnnMate,
-                "SELECT CD, IFNULL(NM, '') AS NM FROM BUMON WHERE KAISYA = @p0 AND CD BETWEEN @p1 AND @p2 ORDER BY CD",
-                mintKaisya, mintCD_from, mintCD_to)
+            wdtb = fncDB_Master(mcnnMate, "BUMON", mintKaisya, mintCD_from, mintCD_to)
 
             mudtBUMON = New typBUMON(wdtb.Rows.Count - 1) {}
             For wintI = 0 To wdtb.Rows.Count - 1
@@ -44,17 +42,7 @@ Namespace clsBUMON
 
         ' 会社の部門コード・名称を dtb（CD, NM 列）に入れる
         Public Sub fncSQL_DataTable_DataGridIndex_Get(ByRef dtb As DataTable)
-            Dim wdtb As DataTable
-            Dim wdrw As DataRow
-
-            wdtb = fncDB_Table(mcnnMate,
-                "SELECT CD, IFNULL(NM, '') AS NM FROM BUMON WHERE KAISYA = @p0 ORDER BY CD",
-                mintKaisya)
-
-            dtb.Clear()
-            For Each wdrw In wdtb.Rows
-                dtb.Rows.Add(CInt(wdrw("CD")), CStr(wdrw("NM")))
-            Next
+            subDB_CDNM(mcnnMate, "BUMON", mintKaisya, dtb)
         End Sub
 
     End Class

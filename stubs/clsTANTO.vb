@@ -54,9 +54,7 @@ Namespace clsTANTO
             Dim wdtb As DataTable
             Dim wintI As Integer
 
-            wdtb = fncDB_Table(mcnnMate,
-                "SELECT CD, IFNULL(NM, '') AS NM FROM TANTO WHERE KAISYA = @p0 AND CD BETWEEN @p1 AND @p2 ORDER BY CD",
-                mintKAISYA, mlngCD_from, mlngCD_to)
+            wdtb = fncDB_Master(mcnnMate, "TANTO", mintKAISYA, mlngCD_from, mlngCD_to)
 
             mudtTANTO = New typTANTO(wdtb.Rows.Count - 1) {}
             For wintI = 0 To wdtb.Rows.Count - 1
@@ -70,17 +68,7 @@ Namespace clsTANTO
 
         ' 会社の担当者コード・名称を dtb（CD, NM 列）に入れる
         Public Sub fncSQL_DataTable_DataGridIndex_Get(ByRef dtb As DataTable)
-            Dim wdtb As DataTable
-            Dim wdrw As DataRow
-
-            wdtb = fncDB_Table(mcnnMate,
-                "SELECT CD, IFNULL(NM, '') AS NM FROM TANTO WHERE KAISYA = @p0 ORDER BY CD",
-                mintKAISYA)
-
-            dtb.Clear()
-            For Each wdrw In wdtb.Rows
-                dtb.Rows.Add(CInt(wdrw("CD")), CStr(wdrw("NM")))
-            Next
+            subDB_CDNM(mcnnMate, "TANTO", mintKAISYA, dtb)
         End Sub
 
     End Class

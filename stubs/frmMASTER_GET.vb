@@ -134,7 +134,6 @@ Namespace frmMASTER_GET
         ''' </summary>
         Private Sub subList_Load()
             Dim wstrTable As String
-            Dim wstrSQL As String
             Dim wdtbList As DataTable = Nothing
 
             Select Case mintInMaster
@@ -152,18 +151,14 @@ Namespace frmMASTER_GET
                 Exit Sub
             End If
 
-            wstrSQL = " SELECT IFNULL(CD, 0) AS CD, IFNULL(NM, '') AS NM FROM " & wstrTable
-            wstrSQL += " WHERE KAISYA = @p0 "
             Try
                 If mlngInCond1_From = 0 And mlngInCond1_To = 0 Then
-                    wstrSQL += " ORDER BY CD "
-                    wdtbList = fncDB_Table(mcnnMate, wstrSQL, mintInKaisya)
+                    wdtbList = fncDB_Master(mcnnMate, wstrTable, mintInKaisya)
                 Else
-                    wstrSQL += " AND CD BETWEEN @p1 AND @p2 ORDER BY CD "
-                    wdtbList = fncDB_Table(mcnnMate, wstrSQL, mintInKaisya, mlngInCond1_From, mlngInCond1_To)
+                    wdtbList = fncDB_Master(mcnnMate, wstrTable, mintInKaisya, mlngInCond1_From, mlngInCond1_To)
                 End If
             Catch ex As Exception
-                mobjCmn.psbログ出力ERR(mstrPGMID, wstrSQL, ex)
+                mobjCmn.psbログ出力ERR(mstrPGMID, wstrTable, ex)
                 Exit Sub
             End Try
 

@@ -25,4 +25,19 @@ Friend Module modDB
         Return fncCommand(cnn, strSQL, args).ExecuteNonQuery()
     End Function
 
+    ''' <summary>Codes and names of a company's master (BUMON, SIIRE, TANTO, TENPO) in code order within a range.</summary>
+    Friend Function fncDB_Master(ByVal cnn As System.Data.OracleClient.OracleConnection, ByVal strTable As String, ByVal intKaisya As Integer,
+                                 Optional ByVal lngFrom As Long = Long.MinValue, Optional ByVal lngTo As Long = Long.MaxValue) As DataTable
+        Return fncDB_Table(cnn, "SELECT CD, IFNULL(NM, '') AS NM FROM " & strTable & " WHERE KAISYA = @p0 AND CD BETWEEN @p1 AND @p2 ORDER BY CD",
+                           intKaisya, lngFrom, lngTo)
+    End Function
+
+    ''' <summary>Fills a table with CD and NM columns with a company's master.</summary>
+    Friend Sub subDB_CDNM(ByVal cnn As System.Data.OracleClient.OracleConnection, ByVal strTable As String, ByVal intKaisya As Integer, ByVal dtb As DataTable)
+        dtb.Clear()
+        For Each wdrw As DataRow In fncDB_Master(cnn, strTable, intKaisya).Rows
+            dtb.Rows.Add(CInt(wdrw("CD")), CStr(wdrw("NM")))
+        Next
+    End Sub
+
 End Module
