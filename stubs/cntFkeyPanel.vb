@@ -84,6 +84,7 @@ Namespace cntFkeyPanel
 
                 Case 1, 2
                     mintLayer = If(intMode = 2, 12, 0)
+                    mlblMsg.Text = mcntFPstrMsg
 
                     For wintI As Integer = 0 To 11
 

@@ -42,7 +42,7 @@ Public Class BudgetTest
             End Sub,
             Sub() subFkey(12),
             Sub() wstrConfirm = fncAnswer(DialogResult.Yes),
-            Sub() wstrMsg = fncMain().CntFP.mcntFPstrMsg}).ToArray())
+            Sub() wstrMsg = fncMain().CntFP.Controls.OfType(Of Label).First().Text}).ToArray())
         Assert.Equal("本店", wstrName)
         Assert.Equal(gstr新規処理, wstrMode)
         Assert.Equal(2, wintRows)
@@ -83,7 +83,7 @@ Public Class BudgetTest
         subRunMain(New Action() {Sub() subFkey(8)}.Concat(fncLoad()).Concat({
             Sub() subFkey(12),
             Sub() fncAnswer(DialogResult.Yes),
-            Sub() wstrMsg = fncMain().CntFP.mcntFPstrMsg}).ToArray())
+            Sub() wstrMsg = fncMain().CntFP.Controls.OfType(Of Label).First().Text}).ToArray())
         Assert.Contains("を削除しました。", wstrMsg)
         Assert.Equal(0, fncStored().Rows.Count)
         Assert.Contains("を予算マスターから削除しました。", fncLog())
