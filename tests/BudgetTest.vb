@@ -42,9 +42,10 @@ Public Class BudgetTest
             End Sub,
             Sub() subFkey(12),
             Sub() wstrConfirm = fncAnswer(DialogResult.Yes),
-            Sub() wstrMsg = fncMain().CntFP.Controls.OfType(Of Label).First().Text}).ToArray())
+            Sub() wstrMsg = fncMain().CntFP.Controls.OfType(Of Label).First().Text}).Concat(fncLoad()).Concat({
+            Sub() wstrMode &= fncMain().lbl処理区分.Text & fncMain().mrsYOSAN.Item(1, "URIAGE").Value}).ToArray())
         Assert.Equal("本店", wstrName)
-        Assert.Equal(gstr新規処理, wstrMode)
+        Assert.Equal(gstr新規処理 & gstr変更処理 & "1500", wstrMode)
         Assert.Equal(2, wintRows)
         Assert.Contains("新規登録処理", wstrConfirm)
         Assert.Contains("を新規登録しました。", wstrMsg)
@@ -87,6 +88,14 @@ Public Class BudgetTest
         Assert.Contains("を削除しました。", wstrMsg)
         Assert.Equal(0, fncStored().Rows.Count)
         Assert.Contains("を予算マスターから削除しました。", fncLog())
+    End Sub
+
+    <Fact>
+    Public Sub AFailedWriteRollsBackAndIsLogged()
+        subPrepare("CREATE TRIGGER T BEFORE INSERT ON YOSAN WHEN NEW.CD = 2 BEGIN SELECT RAISE(ABORT, 'no'); END;")
+        subRunMain(fncLoad().Concat({Sub() subFkey(12), Sub() fncAnswer(DialogResult.Yes)}).ToArray())
+        Assert.Equal(0, fncStored().Rows.Count)
+        Assert.Contains("ERR clsYOSAN", fncLog())
     End Sub
 
     <Fact>

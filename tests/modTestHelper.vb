@@ -21,12 +21,13 @@ Friend Module modTestHelper
         "INSERT INTO TANTO VALUES (1, 1, '山田 太郎', 0, 9), (1, 2, '佐藤 花子', 1234, 5);" &
         "INSERT INTO SNAME VALUES (1, 3, 1, '春夏'), (1, 3, 2, '秋冬');"
 
-    ''' <summary>A new database DB/test.db from the schema with the masters and strRows, and the settings file with subSet's changes.</summary>
+    ''' <summary>A new database DB/test.db from the schema with the masters and strRows, no log, and the settings file with subSet's changes.</summary>
     Friend Sub subPrepare(Optional ByVal strRows As String = "", Optional ByVal subSet As Action(Of clsCommDB.cls初期設定) = Nothing)
         Dim wstrDB As String = IO.Path.Combine(gstrDir, "DB", "test.db")
         IO.Directory.CreateDirectory(IO.Path.Combine(gstrDir, "DB"))
         IO.Directory.CreateDirectory(IO.Path.Combine(gstrDir, "INI"))
         IO.File.Copy(IO.Path.Combine(mstrBuilt, "INI", "SK1215_予算ﾏｽﾀﾒﾝﾃ.xml"), IO.Path.Combine(gstrDir, "INI", "SK1215_予算ﾏｽﾀﾒﾝﾃ.xml"), True)
+        If IO.Directory.Exists(IO.Path.Combine(gstrDir, "LOG")) Then IO.Directory.Delete(IO.Path.Combine(gstrDir, "LOG"), True)
         Microsoft.Data.Sqlite.SqliteConnection.ClearAllPools()
         If IO.File.Exists(wstrDB) Then IO.File.Delete(wstrDB)
         fncSQL(IO.File.ReadAllText(IO.Path.Combine(mstrBuilt, "DB", "schema.sql")) & c_Masters & strRows)
