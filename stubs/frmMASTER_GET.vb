@@ -77,20 +77,8 @@ Namespace frmMASTER_GET
             wcolNM.HeaderText = "名称"
             wcolNM.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.Fill
 
-            dgvBody = New System.Windows.Forms.DataGridView
-            With dgvBody
-                .Dock = System.Windows.Forms.DockStyle.Fill
-                .AutoGenerateColumns = False
-                .ReadOnly = True
-                .AllowUserToAddRows = False
-                .AllowUserToDeleteRows = False
-                .AllowUserToResizeRows = False
-                .RowHeadersVisible = False
-                .MultiSelect = False
-                .SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
-                .AlternatingRowsDefaultCellStyle.BackColor = System.Drawing.Color.LightCyan
-                .Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {wcolCD, wcolNM})
-            End With
+            dgvBody = frmMate2_YOSAN_Out.fnc一覧Grid()
+            dgvBody.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {wcolCD, wcolNM})
 
             Me.Controls.Add(dgvBody)
             Me.Controls.Add(wpnlHead)

@@ -59,10 +59,28 @@ Namespace frmMate2_YOSAN_Out
     ''' <summary>The budget list shared by this output screen and the frmYOSAN_Out stand-in.</summary>
     Friend Module mod予算一覧
 
+        ''' <summary>A read-only list that fills the form and picks whole rows.</summary>
+        Friend Function fnc一覧Grid() As System.Windows.Forms.DataGridView
+            Dim wdgv As New System.Windows.Forms.DataGridView
+            With wdgv
+                .Dock = System.Windows.Forms.DockStyle.Fill
+                .AutoGenerateColumns = False
+                .ReadOnly = True
+                .AllowUserToAddRows = False
+                .AllowUserToDeleteRows = False
+                .AllowUserToResizeRows = False
+                .RowHeadersVisible = False
+                .MultiSelect = False
+                .SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
+                .AlternatingRowsDefaultCellStyle.BackColor = System.Drawing.Color.LightCyan
+            End With
+            Return wdgv
+        End Function
+
         ''' <summary>Lays out the form: condition line on top, the list, the key line below.</summary>
         Friend Function fnc画面作成(ByVal frm As System.Windows.Forms.Form, ByVal strTitle As String, ByVal strKeys As String,
                                 ByRef lblCond As System.Windows.Forms.Label) As System.Windows.Forms.DataGridView
-            Dim wdgv As New System.Windows.Forms.DataGridView
+            Dim wdgv As System.Windows.Forms.DataGridView = fnc一覧Grid()
             Dim wlblFoot As New System.Windows.Forms.Label
             Dim wcol As System.Windows.Forms.DataGridViewTextBoxColumn
             Dim wstrCol() As String = {"TENPO", "KUBN", "YMD", "KISETU", "CD", "URIAGE", "SIIRE", "ARARI", "ZAIKO"}
@@ -90,18 +108,6 @@ Namespace frmMate2_YOSAN_Out
             wlblFoot.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
             wlblFoot.Text = strKeys
 
-            With wdgv
-                .Dock = System.Windows.Forms.DockStyle.Fill
-                .AutoGenerateColumns = False
-                .ReadOnly = True
-                .AllowUserToAddRows = False
-                .AllowUserToDeleteRows = False
-                .AllowUserToResizeRows = False
-                .RowHeadersVisible = False
-                .MultiSelect = False
-                .SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
-                .AlternatingRowsDefaultCellStyle.BackColor = System.Drawing.Color.LightCyan
-            End With
             For wI = 0 To wstrCol.Length - 1
                 wcol = New System.Windows.Forms.DataGridViewTextBoxColumn
                 wcol.Name = wstrCol(wI)
