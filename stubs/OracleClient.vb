@@ -20,7 +20,7 @@ Namespace System.Data.OracleClient
             mcnnSqlite = New Microsoft.Data.Sqlite.SqliteConnection(wbld.ToString)
             mcnnSqlite.Open()
             mcnnSqlite.CreateFunction(Of Object, Object, Object)("NVL", Function(a, b) If(a Is Nothing OrElse IsDBNull(a), b, a))
-            mcnnSqlite.CreateFunction(Of Object(), Object)("DECODE", AddressOf fncDecode)
+            mcnnSqlite.CreateFunction(Of Object)("DECODE", AddressOf fncDecode)
         End Sub
 
         ' DECODE(expr, search1, result1, ..., [default]): the first matching search gives its result.
@@ -116,7 +116,11 @@ Namespace System.Data.OracleClient
             mdrd.Close()
         End Sub
         Public Overrides Function GetSchemaTable() As DataTable
-            Return mdrd.GetSchemaTable()
+            Dim wdtb As DataTable = mdrd.GetSchemaTable()
+            For Each wrow As DataRow In wdtb.Rows
+                wrow("DataType") = GetFieldType(CInt(wrow("ColumnOrdinal")))
+            Next
+            Return wdtb
         End Function
         Public Overrides ReadOnly Property HasRows As Boolean
             Get
@@ -162,8 +166,13 @@ Namespace System.Data.OracleClient
         Public Overrides Function GetDataTypeName(ByVal ordinal As Integer) As String
             Return mdrd.GetDataTypeName(ordinal)
         End Function
+        ' With no row to read, SQLite types a column without a declared type (an expression such as
+        ' NVL(SUB,0)) as Byte(), where Oracle gives it its type: such a column is handed on as Object,
+        ' so that an empty result loads into a table that already has its columns.
         Public Overrides Function GetFieldType(ByVal ordinal As Integer) As Type
-            Return mdrd.GetFieldType(ordinal)
+            Dim wtyp As Type = mdrd.GetFieldType(ordinal)
+            If wtyp Is GetType(Byte()) AndAlso Not mdrd.HasRows Then Return GetType(Object)
+            Return wtyp
         End Function
         Public Overrides Function GetValue(ByVal ordinal As Integer) As Object
             Return mdrd.GetValue(ordinal)

@@ -54,6 +54,7 @@ Public Class BudgetTest
         Assert.Equal(1500L, wdtb.Rows(1)("URIAGE"))
         Assert.Equal("SK1215", wdtb.Rows(0)("PGMID"))
         Assert.Contains("を予算マスターに新規登録しました。", fncLog())
+        Assert.DoesNotContain(" ERR ", fncLog())
     End Sub
 
     <Fact>
@@ -163,6 +164,7 @@ Public Class BudgetTest
         subRunMain(fncLoad(1).Concat({wstepRead}).ToArray())
         subRunMain(fncLoad(2).Concat({wstepRead}).ToArray())
         Assert.Equal("101,大阪物産;1,佐藤 花子;", wstrCodes)
+        Assert.DoesNotContain(" ERR ", fncLog())
     End Sub
 
 End Class

@@ -92,7 +92,7 @@ Public Class SearchTest
     <Fact>
     Public Sub SeasonSearchListsNarrowsByNameAndCodeAndPicks()
         subPrepare("INSERT INTO SNAME VALUES (1, 3, 12, '冬物');")
-        Dim wstrCounts As String = "", wstrPicked As String = Nothing
+        Dim wstrCounts As String = "", wstrPicked As String = Nothing, wstrNone As String = Nothing
         Dim wstepSearch As Func(Of String, String, Action) =
             Function(strRadio, strText) Sub()
                                             Dim wfrm = fncForm(Of FrmKISETU_GET)()
@@ -108,6 +108,8 @@ Public Class SearchTest
             End Sub,
             Sub() wstrCounts = fncGridRows(fncForm(Of FrmKISETU_GET)()) & ",",
             wstepSearch("rdbNm", "冬"),
+            wstepSearch("rdbCd", "9"),
+            Sub() wstrNone = fncAnswer(),
             wstepSearch("rdbCd", "1"),
             Sub()
                 Dim wfrm = fncForm(Of FrmKISETU_GET)()
@@ -116,7 +118,8 @@ Public Class SearchTest
                 subKey(wfrm, Keys.F12)
             End Sub,
             Sub() wstrPicked = fncCtl(Of TextBox)(fncMain(), "txtKISETU").Text & fncCtl(Of TextBox)(fncMain(), "txtKISETUnm").Text)
-        Assert.Equal("3,1,2,", wstrCounts)
+        Assert.Equal("対象データは見つかりませんでした", wstrNone)
+        Assert.Equal("3,1,0,2,", wstrCounts)
         Assert.Equal("12冬物", wstrPicked)
     End Sub
 
