@@ -229,8 +229,8 @@ Public Class FrmKISETU_GET
             Label1.Visible = True
             txtCond1_To.Visible = True
             lblCond1.Text = mstrInCond1_Name
-            ' The trailing 0 in the pattern keeps zero as "0" rather than blank, so CLng later
-            ' gets a number. For example, 0 becomes "0" and 250 becomes "250", up to 13 digits.
+            ' The trailing 0 in the pattern keeps zero as "0" rather than blank. For example, 0
+            ' becomes "0" and 250 becomes "250", up to 13 digits.
             txtCond1_From.Text = Format(mlngInCond1_From, "############0")
             txtCond1_To.Text = Format(mlngInCond1_To, "############0")
 
@@ -307,10 +307,10 @@ Public Class FrmKISETU_GET
         mstrSQL_Main = " "
         mstrSQL_Where = " "
 
-        ' The range comes from the text boxes, not the public fields. Load always fills these
-        ' boxes, because CLng of an empty string raises an exception.
-        mlngCond1_From = CLng(txtCond1_From.Text)
-        mlngCond1_To = CLng(txtCond1_To.Text)
+        ' The range comes from the text boxes, not the public fields. A box left empty or not
+        ' holding a number reads as 0.
+        mlngCond1_From = Val(txtCond1_From.Text)
+        mlngCond1_To = Val(txtCond1_To.Text)
 
         mstrSQL_Main += " SELECT "
         mstrSQL_Main += "        NVL(SUB       ,0  ) AS SUB "
@@ -682,7 +682,7 @@ Public Class FrmKISETU_GET
     End Sub
 
     Private Sub dgvSIRKRT_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvBody.CellContentClick
-        If e.ColumnIndex = 0 Then
+        If e.ColumnIndex = 2 Then
             subOutData_Set()
             Me.Close()
         End If

@@ -91,6 +91,7 @@ Public Class clsMySystem
         ' Rows reach the caller through gDBTable1. The old table is cleared first and then
         ' replaced, so anything still holding the old table sees it emptied.
         gDBTable1 = dt
+        blnRet = gDBTable1.Rows.Count > 0
 
         drdMate.Close()
 
@@ -598,6 +599,8 @@ Public Class clsMySystem
                 strRetSQL += "   AND  A.ABUMON  >= " & gobjBUMON.mudtBUMON(0).mintCD
                 strRetSQL += "   AND  A.ABUMON  <= " & gobjBUMON.mudtBUMON(gintMAXCD).mintCD
                 strRetSQL += "   AND  A.ATEN     =   B.TENPO(+)"
+                strRetSQL += "   AND  A.JAN      =   B.CD(+)"
+                strRetSQL += "   AND  A.ABUMON   =   C.CD(+)"
                 strRetSQL += "   AND  A.MKUBN    IN  (0,2)"
                 strRetSQL += " GROUP BY A.ATEN,A.ABUMON"
 
@@ -622,6 +625,8 @@ Public Class clsMySystem
                 strRetSQL += "    AND  A.SIIRE   >=  " & gobjSIIRE.mudtSIIRE(0).mintCD
                 strRetSQL += "    AND  A.SIIRE   <= " & gobjSIIRE.mudtSIIRE(gintMAXCD).mintCD
                 strRetSQL += "   AND  A.ATEN     =   B.TENPO(+)"
+                strRetSQL += "   AND  A.JAN      =   B.CD(+)"
+                strRetSQL += "   AND  A.SIIRE    =   C.CD(+)"
                 strRetSQL += "   AND  A.MKUBN    IN  (0,2)"
                 strRetSQL += " GROUP BY A.ATEN,A.SIIRE"
 
@@ -646,6 +651,8 @@ Public Class clsMySystem
                 strRetSQL += "    AND  A.TANTO   >=  " & gobjTANTO.mudtTANTO(0).mlngCD
                 strRetSQL += "    AND  A.TANTO   <= " & gobjTANTO.mudtTANTO(gintMAXCD).mlngCD
                 strRetSQL += "   AND  A.ATEN     =   B.TENPO(+)"
+                strRetSQL += "   AND  A.JAN      =   B.CD(+)"
+                strRetSQL += "   AND  A.TANTO    =   C.CD(+)"
                 strRetSQL += "   AND  A.MKUBN    IN  (0,2)"
                 strRetSQL += " GROUP BY A.ATEN,A.TANTO"
 
@@ -857,7 +864,7 @@ Public Class clsMySystem
     '
     ' 備考      : 
     '-------------------------------------------------------------------------------
-    Public Function fncZAIKO_Write_Exec(ByVal strSQL As String, ByVal intRetYOSAN As Integer) As Boolean
+    Public Function fncZAIKO_Write_Exec(ByVal strSQL As String, ByRef intRetYOSAN As Integer) As Boolean
 
         Dim lngRetZAIKO_dat_Haisin As Integer
 

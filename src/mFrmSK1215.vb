@@ -935,7 +935,7 @@ Public Class mFrmSK1215
 
             Case 1
                 Me.BackColor = gcolB新規
-                lbl処理区分.ForeColor = gcolF変更
+                lbl処理区分.ForeColor = gcolF新規
                 lbl処理区分.Text = gstr新規処理
 
             Case 2
@@ -1020,7 +1020,7 @@ Public Class mFrmSK1215
             mintBoxNo = 3
         Else
 
-            If txtTENPO.Focused Then
+            If txtTENPO.Focused Or wintHome = 14 Then
 
                 Call sb検索ByMasterGet(wintHome)
 
@@ -1111,6 +1111,12 @@ Public Class mFrmSK1215
 
                         txtTENPO.SelectAll()
                         txtTENPO.Focus()
+
+                    Case 14
+
+                        CntHP.mcntHP_NAME(8) = .mlngOutCD
+                        mblnChk_Cancel = False
+                        Call subTANTO_Get(True)
 
                 End Select
 
@@ -1644,7 +1650,11 @@ Public Class mFrmSK1215
 
                 If blnRet = True Then
                     ' Each code is matched by a linear scan of the gdecRec budget rows, and the
-                    ' first matching CD wins.
+                    ' first matching CD wins. A code with no budget row shows zeros.
+                    gdecURIAGE = 0
+                    gdecSIIRE = 0
+                    gdecARARI = 0
+                    gdecZAIKO = 0
                     For wJ = 0 To gdecRec - 1
 
                         wDTRow = gdtbYOSAN.Rows(wJ)
@@ -1925,7 +1935,7 @@ Public Class mFrmSK1215
 
                     wintWorkZEN = 0
                     wintPercent = 0
-                    wintWorkZEN = .Item(wintRow, "URIAGE_ZEN").Value
+                    wintWorkZEN = Val(.Item(wintRow, "URIAGE_ZEN").Value)
                     If subPercent(wintRow, wstrCellKEY, wintPercent) = True Then
                         If .Item(wintRow, "URIAGE").Value IsNot "" Then
                             ' The projected amount is last year's value times the percentage,
@@ -1940,7 +1950,7 @@ Public Class mFrmSK1215
 
                     wintWorkZEN = 0
                     wintPercent = 0
-                    wintWorkZEN = .Item(wintRow, "SIIRE_ZEN").Value
+                    wintWorkZEN = Val(.Item(wintRow, "SIIRE_ZEN").Value)
                     If subPercent(wintRow, wstrCellKEY, wintPercent) = True Then
 
                         If .Item(wintRow, "SIIRE").Value IsNot "" Then
@@ -1954,7 +1964,7 @@ Public Class mFrmSK1215
 
                     wintWorkZEN = 0
                     wintPercent = 0
-                    wintWorkZEN = .Item(wintRow, "ARARI_ZEN").Value
+                    wintWorkZEN = Val(.Item(wintRow, "ARARI_ZEN").Value)
                     If subPercent(wintRow, wstrCellKEY, wintPercent) = True Then
 
                         If .Item(wintRow, "ARARI").Value IsNot "" Then
@@ -1968,7 +1978,7 @@ Public Class mFrmSK1215
 
                     wintWorkZEN = 0
                     wintPercent = 0
-                    wintWorkZEN = .Item(wintRow, "ZAIKO_ZEN").Value
+                    wintWorkZEN = Val(.Item(wintRow, "ZAIKO_ZEN").Value)
                     If subPercent(wintRow, wstrCellKEY, wintPercent) = True Then
 
                         If .Item(wintRow, "ZAIKO").Value IsNot "" Then
@@ -1986,7 +1996,7 @@ Public Class mFrmSK1215
     Private Function subPercent(ByVal intRow As Integer, ByVal strCellKey As String, ByRef decWorkYSO As Decimal) As Boolean
         ' A single space is the placeholder subYosan_Rec writes into every percentage cell. This
         ' text means nothing was entered, and no amount is recalculated.
-        If mrsYOSAN.Item(intRow, strCellKey).Text Is " " Then
+        If mrsYOSAN.Item(intRow, strCellKey).Text = " " Then
             Return False
         End If
 
@@ -2797,10 +2807,11 @@ Public Class mFrmSK1215
         Dim wstrSql As String
 
         ' The maximum date is fetched first. When the query returns a row, wstrSql is reused to
-        ' hold its first column, which becomes the date passed to the stock transaction.
+        ' hold its first column, which becomes the date passed to the stock transaction; else 0.
         wstrSql = gobjMySYSTM.fcFind_MAXDATE()
 
         wblnRet = gobjMySYSTM.fnc2SQL_Read_EXEC(wstrSql)
+        wstrSql = "0"
 
         If wblnRet = True Then
             With gobjMySYSTM.drdMate
@@ -2931,6 +2942,10 @@ Public Class mFrmSK1215
 
         wblnDataChk = gobjYOSAN.fnc予算Mate2_Check()
 
+        If wblnDataChk = False Then
+            Return False
+        End If
+
         Return fnc変更処理
 
     End Function
@@ -2977,9 +2992,7 @@ Public Class mFrmSK1215
 
         ' The transaction mode is 1 for new, 2 for change and 3 for delete, the same numbers F6,
         ' F7 and F8 put into mint処理区分.
-        gobjYOSAN.fnc予算Mate2CreateTransa(1, "")
-
-        Return True
+        Return gobjYOSAN.fnc予算Mate2CreateTransa(1, "")
 
     End Function
     Private Function fnc変更処理() As Boolean
@@ -2998,9 +3011,7 @@ Public Class mFrmSK1215
 
         End With
 
-        gobjYOSAN.fnc予算Mate2CreateTransa(2, "")
-
-        Return True
+        Return gobjYOSAN.fnc予算Mate2CreateTransa(2, "")
 
     End Function
     Private Function fnc削除処理() As Boolean
@@ -3016,9 +3027,7 @@ Public Class mFrmSK1215
 
         End With
 
-        gobjYOSAN.fnc予算Mate2CreateTransa(3, "")
-
-        Return True
+        Return gobjYOSAN.fnc予算Mate2CreateTransa(3, "")
 
     End Function
 

@@ -396,8 +396,7 @@ Namespace GrapeCity.Win.ElTabelle
         ''' <summary>
         ''' The grid stores typed text as it is, so a number cell's text is turned back into a
         ''' number here: thousands separators are allowed, a blank holds Nothing, and text that is
-        ''' not a number gives back the value from before the edit. A text cell left unchanged
-        ''' keeps the object it held.
+        ''' not a number gives back the value from before the edit.
         ''' </summary>
         Protected Overrides Sub OnCellEndEdit(ByVal e As DataGridViewCellEventArgs)
 
@@ -415,11 +414,6 @@ Namespace GrapeCity.Win.ElTabelle
                 Else
                     wobjCell.Value = mobjEditValue
                 End If
-
-            ElseIf TypeOf mobjEditValue Is String AndAlso String.Equals(wobjCell.Value, mobjEditValue) Then
-
-                ' Unchanged text keeps the very object that was written before.
-                wobjCell.Value = mobjEditValue
 
             End If
 

@@ -59,19 +59,21 @@ Public Class BudgetTest
 
     <Fact>
     Public Sub RegisteredMonthLoadsInChangeModeAndF12WritesOnlyTheEditedRow()
-        subPrepare(fncRows("100", "200") & "UPDATE YOSAN SET PGMID = 'OLD';")
-        Dim wstrMode As String = Nothing, wdecShown As Object = Nothing
+        subPrepare(fncRows("100", "200") & "UPDATE YOSAN SET PGMID = 'OLD'; INSERT INTO BUMON VALUES (1, 3, '雑貨');")
+        Dim wstrMode As String = Nothing, wdecShown As Object = Nothing, wdecNoRow As Object = Nothing
         subRunMain(fncLoad().Concat({
             Sub()
                 Dim wfrm = fncMain()
                 wstrMode = wfrm.lbl処理区分.Text
                 wdecShown = wfrm.mrsYOSAN.Item(1, "URIAGE").Value
+                wdecNoRow = wfrm.mrsYOSAN.Item(2, "URIAGE").Value
                 wfrm.mrsYOSAN.Item(1, "URIAGE").Value = 250
             End Sub,
             Sub() subFkey(12),
             Sub() fncAnswer(DialogResult.Yes)}).ToArray())
         Assert.Equal(gstr変更処理, wstrMode)
         Assert.Equal(200D, CDec(wdecShown))
+        Assert.Equal(0D, CDec(wdecNoRow))
         Dim wdtb = fncStored()
         Assert.Equal({100L, 250L}, {wdtb.Rows(0)("URIAGE"), wdtb.Rows(1)("URIAGE")})
         Assert.Equal({"OLD", "SK1215"}, {wdtb.Rows(0)("PGMID"), wdtb.Rows(1)("PGMID")})
@@ -94,7 +96,9 @@ Public Class BudgetTest
     <Fact>
     Public Sub AFailedWriteRollsBackAndIsLogged()
         subPrepare("CREATE TRIGGER T BEFORE INSERT ON YOSAN WHEN NEW.CD = 2 BEGIN SELECT RAISE(ABORT, 'no'); END;")
-        subRunMain(fncLoad().Concat({Sub() subFkey(12), Sub() fncAnswer(DialogResult.Yes)}).ToArray())
+        Dim wstrMsg As String = Nothing
+        subRunMain(fncLoad().Concat({Sub() subFkey(12), Sub() fncAnswer(DialogResult.Yes), Sub() wstrMsg = fncAnswer()}).ToArray())
+        Assert.Contains("の登録(削除)に失敗しました。", wstrMsg)
         Assert.Equal(0, fncStored().Rows.Count)
         Assert.Contains("ERR clsYOSAN", fncLog())
     End Sub
@@ -133,12 +137,22 @@ Public Class BudgetTest
         Assert.Equal(14, wintMaster)
         Assert.Equal("担当者未登録", wstrStaff)
         Assert.Equal("店舗未登録", wstrUnknown)
-        subPrepare(subSet:=Sub(s) s.Xml処理店舗 = "2")
+        subPrepare(subSet:=Sub(s)
+                               s.Xml処理店舗 = "2"
+                               s.Xml担当者 = "00000"
+                           End Sub)
         subRunMain(
             Sub()
+                Dim wdgv = fncForm(Of frmMASTER_GET.mfrmMASTER_GET)().Controls.OfType(Of DataGridView)().First()
+                wdgv.CurrentCell = wdgv.Rows(0).Cells(0)
+                subKey(fncForm(Of frmMASTER_GET.mfrmMASTER_GET)(), Keys.F12)
+            End Sub,
+            Sub()
+                wstrStaff = fncMain().CntHP.mcntHP_NAME(8) & fncMain().CntHP.mcntHP_NAME(9)
                 wstrLocked = fncCtl(Of TextBox)(fncMain(), "txtTENPO").Text & fncCtl(Of TextBox)(fncMain(), "txtNM").Text
                 wblnEnabled = fncCtl(Of TextBox)(fncMain(), "txtTENPO").Enabled
             End Sub)
+        Assert.Equal("1山田 太郎", wstrStaff)
         Assert.Equal("2駅前店", wstrLocked)
         Assert.False(wblnEnabled)
     End Sub

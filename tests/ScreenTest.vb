@@ -118,9 +118,15 @@ Public Class ScreenTest
                     .ActiveCellKey = "URIAGE"
                     wstrPercent = .Item(0, "URIAGE_YSO").Text
                     wobjBudget = .Item(0, "URIAGE").Value
+                    .ActiveMRowIndex = 1
+                    .ActiveCellKey = "URIAGE_YSO"
+                    .BeginEdit(False)
+                    .EndEdit()
+                    .ActiveCellKey = "URIAGE"
+                    wstrPercent &= "," & .Item(1, "URIAGE_YSO").Text & .Item(1, "URIAGE").Value
                 End With
             End Sub}).ToArray())
-        Assert.Equal("110%", wstrPercent)
+        Assert.Equal("110%, 0", wstrPercent)
         Assert.Equal(135801D, CDec(wobjBudget))
     End Sub
 

@@ -107,6 +107,8 @@ Public Class SearchTest
                 subFkey(11)
             End Sub,
             Sub() wstrCounts = fncGridRows(fncForm(Of FrmKISETU_GET)()) & ",",
+            Sub() fncCtl(Of TextBox)(fncForm(Of FrmKISETU_GET)(), "txtCond1_From").Text = "",
+            wstepSearch("rdbCd", ""),
             wstepSearch("rdbNm", "冬"),
             wstepSearch("rdbCd", "9"),
             Sub() wstrNone = fncAnswer(),
@@ -117,10 +119,21 @@ Public Class SearchTest
                 wdgv.CurrentCell = wdgv.Rows(1).Cells(0)
                 subKey(wfrm, Keys.F12)
             End Sub,
-            Sub() wstrPicked = fncCtl(Of TextBox)(fncMain(), "txtKISETU").Text & fncCtl(Of TextBox)(fncMain(), "txtKISETUnm").Text)
+            Sub() wstrPicked = fncCtl(Of TextBox)(fncMain(), "txtKISETU").Text & fncCtl(Of TextBox)(fncMain(), "txtKISETUnm").Text,
+            Sub()
+                subFkey(3)
+                fncCtl(Of TextBox)(fncMain(), "txtKISETU").Focus()
+                subFkey(11)
+            End Sub,
+            Sub()
+                Dim wdgv = fncCtl(Of DataGridView)(fncForm(Of FrmKISETU_GET)(), "dgvBody")
+                wdgv.CurrentCell = wdgv.Rows(0).Cells(2)
+                GetType(DataGridView).GetMethod("OnCellContentClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(wdgv, {New DataGridViewCellEventArgs(2, 0)})
+            End Sub,
+            Sub() wstrPicked &= "," & fncCtl(Of TextBox)(fncMain(), "txtKISETU").Text)
         Assert.Equal("対象データは見つかりませんでした", wstrNone)
-        Assert.Equal("3,1,0,2,", wstrCounts)
-        Assert.Equal("12冬物", wstrPicked)
+        Assert.Equal("3,3,1,0,2,", wstrCounts)
+        Assert.Equal("12冬物,1", wstrPicked)
     End Sub
 
 End Class
