@@ -1639,9 +1639,9 @@ Public Class mFrmSK1215
         Dim wCD As Long
         Dim wCD_DB As Long
 
-        ' Rows are filled only when gintMAXCD is above zero. The loop includes gintMAXCD, so it is
-        ' treated as the last row index, not as a count.
-        If gintMAXCD > 0 Then
+        ' Rows are filled only when there is a code (gintMAXCD 0 or more). The loop includes
+        ' gintMAXCD, so it is treated as the last row index, not as a count.
+        If gintMAXCD >= 0 Then
             For wI = 0 To gintMAXCD
 
                 wintRow = wI

@@ -177,7 +177,9 @@ Public Class BudgetTest
         Dim wstepRead As Action = Sub() wstrCodes &= fncMain().mrsYOSAN.Item(0, "CD").Value & "," & fncMain().mrsYOSAN.Item(1, "NM").Value & ";"
         subRunMain(fncLoad(1).Concat({wstepRead}).ToArray())
         subRunMain(fncLoad(2).Concat({wstepRead}).ToArray())
-        Assert.Equal("101,大阪物産;1,佐藤 花子;", wstrCodes)
+        fncSQL("DELETE FROM TANTO WHERE CD = 2")
+        subRunMain(fncLoad(2).Concat({Sub() wstrCodes &= fncMain().mrsYOSAN.Item(0, "NM").Value}).ToArray())
+        Assert.Equal("101,大阪物産;1,佐藤 花子;山田 太郎", wstrCodes)
         Assert.DoesNotContain(" ERR ", fncLog())
     End Sub
 
