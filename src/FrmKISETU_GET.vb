@@ -102,7 +102,7 @@ Public Class FrmKISETU_GET
     Const mstrPGMID As String = "FrmKISETU_GET"
 
 
-    Private Sub mfrmMASTER_GET_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+    Private Sub mfrm_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         'フォーム終了時の明示的終了確認
         mDBTable.Dispose()
     End Sub
@@ -363,7 +363,7 @@ Public Class FrmKISETU_GET
         NnsTxtSearch.Focus()        '入力フィールドへフォーカス
     End Sub
 
-    Private Sub rdbKana_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdbNm.CheckedChanged
+    Private Sub rdbNm_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdbNm.CheckedChanged
         pnlCd_Kana_Ctrl()           '検索条件パネル内コントロール操作
         NnsTxtSearch.Focus()        '入力フィールドへフォーカス
     End Sub
@@ -637,7 +637,7 @@ Public Class FrmKISETU_GET
     ''' </summary>
     Private Function fncSQL_EXEC(ByVal strPROGID As String, ByVal strSQL As String) As Boolean
         'SQL処理実行
-        Dim rdrdr As OracleClient.OracleDataReader = Nothing
+        Dim drdData As OracleClient.OracleDataReader = Nothing
         Dim intCnt As Integer = 0             '汎用整数型
         '
         Try
@@ -646,11 +646,11 @@ Public Class FrmKISETU_GET
                 .Connection = mcnnMate
             End With
 
-            rdrdr = mcmdMate.ExecuteReader
+            drdData = mcmdMate.ExecuteReader
             ' The table is cleared only after ExecuteReader has succeeded, so a failed query
             ' leaves the previous rows in mDBTable and in the grid.
             mDBTable.Clear()
-            mDBTable.Load(rdrdr, LoadOption.OverwriteChanges)
+            mDBTable.Load(drdData, LoadOption.OverwriteChanges)
             fncSQL_EXEC = True
         Catch ex As Exception
             mobjCmn.psbログ出力ERR(strPROGID, strSQL, Nothing)
@@ -681,7 +681,7 @@ Public Class FrmKISETU_GET
         Me.Close()
     End Sub
 
-    Private Sub dgvSIRKRT_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvBody.CellContentClick
+    Private Sub dgvbody_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvBody.CellContentClick
         If e.ColumnIndex = 2 Then
             subOutData_Set()
             Me.Close()

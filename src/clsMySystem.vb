@@ -214,7 +214,7 @@ Public Class clsMySystem
     '------------------------------------------------------------------------------
     Public Function fnc2SQL_DataTable_EXEC(ByVal strSQL As String, ByRef DBTable As DataTable) As Boolean
 
-        Dim da As OracleDataReader
+        Dim drdData As OracleDataReader
         '
         Dim TBC As New ArrayList    ' 作成するテーブル名のArrayList
         Dim n As Integer = 0
@@ -226,7 +226,7 @@ Public Class clsMySystem
             End With
             '
             'SQL SELECT実行
-            da = mcmdMate.ExecuteReader()
+            drdData = mcmdMate.ExecuteReader()
 
             ' データテーブルの設定
             With DBTable
@@ -234,7 +234,7 @@ Public Class clsMySystem
                 '   （テーブル設定時にToList(データテーブル)しないと、過去の内容がクリアされていない為）
                 .Clear()
                 ' 取得したデータでデータテーブルを作成
-                .Load(da, LoadOption.OverwriteChanges)
+                .Load(drdData, LoadOption.OverwriteChanges)
             End With
             ' True only means the query ran; an empty result also returns True, with zero rows
             ' loaded. If Load fails after Clear, the caller's table is left empty.
@@ -866,7 +866,7 @@ Public Class clsMySystem
     '-------------------------------------------------------------------------------
     Public Function fncZAIKO_Write_Exec(ByVal strSQL As String, ByRef intRetYOSAN As Integer) As Boolean
 
-        Dim lngRetZAIKO_dat_Haisin As Integer
+        Dim intRetZAIKO As Integer
 
         With mcmdMate
             ' The other executors in this class never set CommandType, so they run with whatever
@@ -883,9 +883,9 @@ Public Class clsMySystem
         mcmdMate.Transaction = mtrnOracle
 
         ' An exception here propagates to fncZAIKO_CreateTransa, whose Catch rolls back.
-        lngRetZAIKO_dat_Haisin = mcmdMate.ExecuteNonQuery()
+        intRetZAIKO = mcmdMate.ExecuteNonQuery()
 
-        intRetYOSAN = intRetYOSAN + lngRetZAIKO_dat_Haisin
+        intRetYOSAN = intRetYOSAN + intRetZAIKO
 
     End Function
 

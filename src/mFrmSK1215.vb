@@ -993,7 +993,7 @@ Public Class mFrmSK1215
                 .mlngInCond2_From = 1
                 .mlngInCond2_To = 3
 
-                Call suSet_YMD()
+                Call subSet_YMD()
 
                 .mlngInCond3_From = gintDate_F
                 .mlngInCond3_To = gintDate_T
@@ -1131,7 +1131,7 @@ Public Class mFrmSK1215
         End With
 
     End Sub
-    Sub suSet_YMD()
+    Sub subSet_YMD()
         Dim wintS As Integer
         Dim wstrM As String
 
@@ -1355,7 +1355,7 @@ Public Class mFrmSK1215
 
         If txtYYYYMM.Text = "" Then
 
-            suSet_YMD()
+            subSet_YMD()
 
         End If
 
@@ -1623,7 +1623,7 @@ Public Class mFrmSK1215
     Private Sub sub予算内容表示(ByVal blnRet As Boolean)
 
         ' mudtStock gets gintMAXCD + 1 entries (0 to gintMAXCD), one per grid row filled below.
-        ' subStoc_Chk reads it at the same indexes.
+        ' subStock_Chk reads it at the same indexes.
         ReDim mudtStock(gintMAXCD)
 
         Me.Refresh()
@@ -1769,7 +1769,7 @@ Public Class mFrmSK1215
 
         With mrsYOSAN
 
-            ' This snapshot of the loaded values is what subStoc_Chk compares against at save
+            ' This snapshot of the loaded values is what subStock_Chk compares against at save
             ' time. A row nobody edited gets its skip flag set.
             mudtStock(intRow).mlngCD = .Item(intRow, "CD").Value
             mudtStock(intRow).mdecURIAGE = .Item(intRow, "URIAGE").Value
@@ -1788,7 +1788,7 @@ Public Class mFrmSK1215
             .Item(intRow, "SIIRE").Value = gdecSIIRE
             .Item(intRow, "ARARI").Value = gdecARARI
             .Item(intRow, "ZAIKO").Value = gdecZAIKO
-            ' A single space marks an empty percentage cell, and subPercent tests for it.
+            ' A single space marks an empty percentage cell, and fncPercent tests for it.
             ' Previous-year cells are blanked the same way until subLastYear fills them.
             .Item(intRow, "URIAGE_YSO").Text = " "
             .Item(intRow, "SIIRE_YSO").Text = " "
@@ -1900,9 +1900,9 @@ Public Class mFrmSK1215
 
     Private Sub mrsYOSAN_LeaveCell(ByVal sender As Object, ByVal e As GrapeCity.Win.ElTabelle.MLeaveCellEventArgs) Handles mrsYOSAN.LeaveCell
 
-        Dim wintPercent As Decimal
+        Dim wdecPercent As Decimal
         Dim wCD As Long
-        Dim wintWorkZEN As Decimal
+        Dim wdecWorkZEN As Decimal
         Dim wintRow As Integer
         Dim wstrCellKEY As String
 
@@ -1910,8 +1910,8 @@ Public Class mFrmSK1215
 
         wstrCellKEY = mrsYOSAN.ActiveCellKey
         wCD = 0
-        wintWorkZEN = 0
-        wintPercent = 0
+        wdecWorkZEN = 0
+        wdecPercent = 0
 
         ' A negative row index means no row is active, so nothing is recalculated.
         If wintRow < 0 Then Exit Sub
@@ -1933,28 +1933,28 @@ Public Class mFrmSK1215
 
                 Case "URIAGE_YSO" '売上
 
-                    wintWorkZEN = 0
-                    wintPercent = 0
-                    wintWorkZEN = Val(.Item(wintRow, "URIAGE_ZEN").Value)
-                    If subPercent(wintRow, wstrCellKEY, wintPercent) = True Then
+                    wdecWorkZEN = 0
+                    wdecPercent = 0
+                    wdecWorkZEN = Val(.Item(wintRow, "URIAGE_ZEN").Value)
+                    If fncPercent(wintRow, wstrCellKEY, wdecPercent) = True Then
                         If .Item(wintRow, "URIAGE").Value IsNot "" Then
                             ' The projected amount is last year's value times the percentage,
                             ' using integer division. Example: 123456 at 105% gives 12962880 \ 100
                             ' = 129628; the fraction is dropped. CLng rounds the percentage to an
                             ' integer first, so 102.5 becomes 102 (round half to even).
-                            .Item(wintRow, "URIAGE").Value = CLng(wintWorkZEN) * CLng(wintPercent) \ 100
+                            .Item(wintRow, "URIAGE").Value = CLng(wdecWorkZEN) * CLng(wdecPercent) \ 100
                         End If
                     End If
 
                 Case "SIIRE_YSO" '仕入
 
-                    wintWorkZEN = 0
-                    wintPercent = 0
-                    wintWorkZEN = Val(.Item(wintRow, "SIIRE_ZEN").Value)
-                    If subPercent(wintRow, wstrCellKEY, wintPercent) = True Then
+                    wdecWorkZEN = 0
+                    wdecPercent = 0
+                    wdecWorkZEN = Val(.Item(wintRow, "SIIRE_ZEN").Value)
+                    If fncPercent(wintRow, wstrCellKEY, wdecPercent) = True Then
 
                         If .Item(wintRow, "SIIRE").Value IsNot "" Then
-                            .Item(wintRow, "SIIRE").Value = CLng(wintWorkZEN) * CLng(wintPercent) \ 100
+                            .Item(wintRow, "SIIRE").Value = CLng(wdecWorkZEN) * CLng(wdecPercent) \ 100
 
                         End If
 
@@ -1962,13 +1962,13 @@ Public Class mFrmSK1215
 
                 Case "ARARI_YSO" '粗利
 
-                    wintWorkZEN = 0
-                    wintPercent = 0
-                    wintWorkZEN = Val(.Item(wintRow, "ARARI_ZEN").Value)
-                    If subPercent(wintRow, wstrCellKEY, wintPercent) = True Then
+                    wdecWorkZEN = 0
+                    wdecPercent = 0
+                    wdecWorkZEN = Val(.Item(wintRow, "ARARI_ZEN").Value)
+                    If fncPercent(wintRow, wstrCellKEY, wdecPercent) = True Then
 
                         If .Item(wintRow, "ARARI").Value IsNot "" Then
-                            .Item(wintRow, "ARARI").Value = CLng(wintWorkZEN) * CLng(wintPercent) \ 100
+                            .Item(wintRow, "ARARI").Value = CLng(wdecWorkZEN) * CLng(wdecPercent) \ 100
 
                         End If
 
@@ -1976,13 +1976,13 @@ Public Class mFrmSK1215
 
                 Case "ZAIKO_YSO"
 
-                    wintWorkZEN = 0
-                    wintPercent = 0
-                    wintWorkZEN = Val(.Item(wintRow, "ZAIKO_ZEN").Value)
-                    If subPercent(wintRow, wstrCellKEY, wintPercent) = True Then
+                    wdecWorkZEN = 0
+                    wdecPercent = 0
+                    wdecWorkZEN = Val(.Item(wintRow, "ZAIKO_ZEN").Value)
+                    If fncPercent(wintRow, wstrCellKEY, wdecPercent) = True Then
 
                         If .Item(wintRow, "ZAIKO").Value IsNot "" Then
-                            .Item(wintRow, "ZAIKO").Value = CLng(wintWorkZEN) * CLng(wintPercent) \ 100
+                            .Item(wintRow, "ZAIKO").Value = CLng(wdecWorkZEN) * CLng(wdecPercent) \ 100
 
                         End If
 
@@ -1993,7 +1993,7 @@ Public Class mFrmSK1215
         End With
     End Sub
 
-    Private Function subPercent(ByVal intRow As Integer, ByVal strCellKey As String, ByRef decWorkYSO As Decimal) As Boolean
+    Private Function fncPercent(ByVal intRow As Integer, ByVal strCellKey As String, ByRef decWorkYSO As Decimal) As Boolean
         ' A single space is the placeholder subYosan_Rec writes into every percentage cell. This
         ' text means nothing was entered, and no amount is recalculated.
         If mrsYOSAN.Item(intRow, strCellKey).Text = " " Then
@@ -2013,7 +2013,7 @@ Public Class mFrmSK1215
 
     End Function
 
-    Private Sub subFORCUS(ByVal sender As Object, ByVal e As GrapeCity.Win.ElTabelle.MLeaveCellEventArgs)
+    Private Sub subFOCUS(ByVal sender As Object, ByVal e As GrapeCity.Win.ElTabelle.MLeaveCellEventArgs)
         Dim wintRow As Integer
         Dim wstrCellKEY As String
 
@@ -2068,13 +2068,13 @@ Public Class mFrmSK1215
                 .mudtYOSAN(wintRow).mdecZAIKO = CInt(mrsYOSAN.Item(wintRow, "ZAIKO").Value)
             End With
 
-            Call subStoc_Chk(wintRow)
+            Call subStock_Chk(wintRow)
 
         Next
 
     End Sub
 
-    Private Sub subStoc_Chk(ByVal intIndex As Integer)
+    Private Sub subStock_Chk(ByVal intIndex As Integer)
 
         ' All four amounts must equal the loaded snapshot for the row to be skipped. A change in
         ' any one of them clears the skip flag.
@@ -2353,7 +2353,7 @@ Public Class mFrmSK1215
 
         gFrm集計明細.WindowState = FormWindowState.Minimized
 
-        Call subUriake_SIIRE()
+        Call subUriage_SIIRE()
 
         Call subSiire_SIIRE()
 
@@ -2361,7 +2361,7 @@ Public Class mFrmSK1215
 
     End Function
 
-    Private Sub subUriake_SIIRE()
+    Private Sub subUriage_SIIRE()
 
         Dim wFrm As Frm集計明細.mFrm集計明細
 
@@ -2532,7 +2532,7 @@ Public Class mFrmSK1215
 
         gFrm集計明細.WindowState = FormWindowState.Minimized
 
-        Call subUriake_TANTO()
+        Call subUriage_TANTO()
 
         Call subSiire_TANTO()
 
@@ -2540,7 +2540,7 @@ Public Class mFrmSK1215
 
     End Function
 
-    Private Sub subUriake_TANTO()
+    Private Sub subUriage_TANTO()
 
         Dim wFrm As Frm集計明細.mFrm集計明細
 
@@ -2710,9 +2710,9 @@ Public Class mFrmSK1215
 
     End Sub
 
-    Private Sub subGetNM(ByVal gintKUBN As Integer)
+    Private Sub subGetNM(ByVal intKUBN As Integer)
 
-        Select Case gintKUBN
+        Select Case intKUBN
             Case gint部門
                 Call subGetBUMON_NM()
 
