@@ -823,14 +823,14 @@ Public Class clsMySystem
             ' committed.
             mtrnOracle.Commit()
 
-            ' 処理 values 1, 2 and 3 log registration, change and deletion; any other value commits
-            ' without a log line. Format with "####/##" puts a slash before the last two digits,
-            ' e.g. 123456 becomes "1234/56".
-            If (処理 = 1) Then
+            ' 処理 values gint新規処理, gint変更処理 and gint削除処理 log registration, change and
+            ' deletion; any other value commits without a log line. Format with "####/##" puts a
+            ' slash before the last two digits, e.g. 123456 becomes "1234/56".
+            If (処理 = gint新規処理) Then
                 Call mobjcommDB.psbログ出力(mstrPGMID & " 予算:" & Format(mintYYYYMM, "####/##") & " を予算マスターに新規登録しました。" & " 担当者:" & mlngTANTO)
-            ElseIf (処理 = 2) Then
+            ElseIf (処理 = gint変更処理) Then
                 Call mobjcommDB.psbログ出力(mstrPGMID & " 予算:" & Format(mintYYYYMM, "####/##") & " を予算マスターに変更登録しました。" & " 担当者:" & mlngTANTO)
-            ElseIf (処理 = 3) Then
+            ElseIf (処理 = gint削除処理) Then
                 Call mobjcommDB.psbログ出力(mstrPGMID & " 予算:" & Format(mintYYYYMM, "####/##") & " を予算マスターから削除しました。" & "   担当者:" & mlngTANTO)
             End If
 

@@ -251,7 +251,7 @@ Public Class mFrmSK1215
             .AutoSize = False
         End With
 
-        mint処理区分 = 0
+        mint処理区分 = gintフリー処理
         sub処理区分画面設定()
 
         Call subXml_画面定義_Read()
@@ -480,18 +480,18 @@ Public Class mFrmSK1215
     End Sub
 
     Private Sub sub画面初期化()
-        Fkey(1) = True
-        Fkey(3) = True
-        Fkey(5) = True
-        Fkey(6) = True
-        Fkey(7) = True
-        Fkey(8) = True
-        Fkey(9) = True
-        Fkey(11) = True
-        Fkey(12) = False
-        Fkey(13) = True
-        Fkey(17) = True
-        mint処理区分 = 0
+        Fkey(F終了) = True
+        Fkey(F中止) = True
+        Fkey(Fフリー) = True
+        Fkey(F新規) = True
+        Fkey(F変更) = True
+        Fkey(F削除) = True
+        Fkey(F出力) = True
+        Fkey(F検索) = True
+        Fkey(F実行) = False
+        Fkey(F担当) = True
+        Fkey(F設定) = True
+        mint処理区分 = gintフリー処理
         sub処理区分画面設定()
         subFkey_Function()
 
@@ -499,7 +499,7 @@ Public Class mFrmSK1215
 
         ' An ini mode below 3 (free, new or change) becomes the starting mode. Delete cannot be
         ' the starting mode.
-        If gintIniメンテMode < 3 Then
+        If gintIniメンテMode < gint削除処理 Then
 
             mint処理区分 = gintIniメンテMode
             sub処理区分画面設定()
@@ -507,7 +507,7 @@ Public Class mFrmSK1215
         End If
         gintKUBN = 0
         gintYYYYMM = 0
-        mint処理区分Stock = 0
+        mint処理区分Stock = gintフリー処理
 
         cmbKUBN.SelectedIndex = -1
 
@@ -783,30 +783,30 @@ Public Class mFrmSK1215
 
         Select Case e
 
-            Case 1
+            Case F終了
                 Me.Close()
 
-            Case 3
+            Case F中止
                 Call subResetErr()
                 Call sub画面初期化()
 
-            Case 5
-                mint処理区分 = 0
+            Case Fフリー
+                mint処理区分 = gintフリー処理
                 Call sub処理区分画面設定()
 
-            Case 6
-                mint処理区分 = 1
+            Case F新規
+                mint処理区分 = gint新規処理
                 Call sub処理区分画面設定()
 
-            Case 7
-                mint処理区分 = 2
+            Case F変更
+                mint処理区分 = gint変更処理
                 Call sub処理区分画面設定()
 
-            Case 8
-                mint処理区分 = 3
+            Case F削除
+                mint処理区分 = gint削除処理
                 Call sub処理区分画面設定()
 
-            Case 9
+            Case F出力
 
                 Dim wfrm As frmMate2_YOSAN_Out.mFrmMate2YOSAN_OUT
 
@@ -863,10 +863,10 @@ Public Class mFrmSK1215
                 wfrm.mintInMode = 0
                 wfrm = Nothing
 
-            Case 11 '検索
+            Case F検索 '検索
                 Call sub検索()
 
-            Case 12
+            Case F実行
 
                 Call subResetErr()
 
@@ -884,11 +884,11 @@ Public Class mFrmSK1215
 
                 Call sub画面初期化()
 
-            Case 13 '担当者変更
+            Case F担当 '担当者変更
                 mblnChk_Cancel = True
                 subHome_Key_Down(0)
 
-            Case 17 '設定
+            Case F設定 '設定
                 Dim wfrm As FrmSK1215_設定
                 wfrm = New FrmSK1215_設定
                 wfrm.ShowDialog()
@@ -928,28 +928,28 @@ Public Class mFrmSK1215
     Private Sub sub処理区分画面設定()
         Select Case mint処理区分
 
-            Case 0
+            Case gintフリー処理
                 Me.BackColor = gcolBフリー
                 lbl処理区分.ForeColor = gcolFフリー
                 lbl処理区分.Text = gstrフリー処理
 
-            Case 1
+            Case gint新規処理
                 Me.BackColor = gcolB新規
                 lbl処理区分.ForeColor = gcolF新規
                 lbl処理区分.Text = gstr新規処理
 
-            Case 2
+            Case gint変更処理
                 Me.BackColor = gcolB変更
                 lbl処理区分.ForeColor = gcolF変更
                 lbl処理区分.Text = gstr変更処理
 
-            Case 3
+            Case gint削除処理
                 Me.BackColor = gcolB削除
                 lbl処理区分.ForeColor = gcolF削除
                 lbl処理区分.Text = gstr削除処理
                 mrsYOSAN.Enabled = False
 
-            Case 4
+            Case 出力
                 Me.BackColor = gcolB印字
                 lbl処理区分.ForeColor = gcolF印字
                 lbl処理区分.Text = gstr印字処理
@@ -1539,18 +1539,18 @@ Public Class mFrmSK1215
 
             Call sub処理区分画面設定()
 
-            Fkey(3) = True        ' F3
-            Fkey(7) = True        ' F7
-            Fkey(8) = True        ' F8
+            Fkey(F中止) = True        ' F3
+            Fkey(F変更) = True        ' F7
+            Fkey(F削除) = True        ' F8
 
-            Fkey(12) = True        ' F12
-            Fkey(1) = False
-            Fkey(5) = False
-            Fkey(6) = False
-            Fkey(9) = False
-            Fkey(11) = False
-            Fkey(13) = False
-            Fkey(17) = False
+            Fkey(F実行) = True        ' F12
+            Fkey(F終了) = False
+            Fkey(Fフリー) = False
+            Fkey(F新規) = False
+            Fkey(F出力) = False
+            Fkey(F検索) = False
+            Fkey(F担当) = False
+            Fkey(F設定) = False
 
             Call subFkey_Function()
 
@@ -1583,17 +1583,17 @@ Public Class mFrmSK1215
             mint処理区分 = gint新規処理
             Call sub処理区分画面設定()
 
-            Fkey(3) = True        ' F3
-            Fkey(12) = True        ' F12
-            Fkey(1) = False
-            Fkey(5) = False
-            Fkey(6) = False
-            Fkey(7) = False
-            Fkey(8) = False
-            Fkey(9) = False
-            Fkey(11) = False
-            Fkey(13) = False
-            Fkey(17) = False
+            Fkey(F中止) = True        ' F3
+            Fkey(F実行) = True        ' F12
+            Fkey(F終了) = False
+            Fkey(Fフリー) = False
+            Fkey(F新規) = False
+            Fkey(F変更) = False
+            Fkey(F削除) = False
+            Fkey(F出力) = False
+            Fkey(F検索) = False
+            Fkey(F担当) = False
+            Fkey(F設定) = False
 
             mblnERR_On = False
 
@@ -2990,9 +2990,8 @@ Public Class mFrmSK1215
             .mudtYOSAN(0).mstrPGMID = gstrPGMID
         End With
 
-        ' The transaction mode is 1 for new, 2 for change and 3 for delete, the same numbers F6,
-        ' F7 and F8 put into mint処理区分.
-        Return gobjYOSAN.fnc予算Mate2CreateTransa(1, "")
+        ' The transaction mode is the processing mode that F6, F7 and F8 put into mint処理区分.
+        Return gobjYOSAN.fnc予算Mate2CreateTransa(gint新規処理, "")
 
     End Function
     Private Function fnc変更処理() As Boolean
@@ -3011,7 +3010,7 @@ Public Class mFrmSK1215
 
         End With
 
-        Return gobjYOSAN.fnc予算Mate2CreateTransa(2, "")
+        Return gobjYOSAN.fnc予算Mate2CreateTransa(gint変更処理, "")
 
     End Function
     Private Function fnc削除処理() As Boolean
@@ -3027,7 +3026,7 @@ Public Class mFrmSK1215
 
         End With
 
-        Return gobjYOSAN.fnc予算Mate2CreateTransa(3, "")
+        Return gobjYOSAN.fnc予算Mate2CreateTransa(gint削除処理, "")
 
     End Function
 
