@@ -478,8 +478,6 @@ Public Class FrmKISETU_GET
     ''' </summary>
     Private Function fcGet_Exec() As Boolean
         'データ検索処理
-        Dim lngCNT As Decimal = 0
-
         Me.Refresh()
 
         If fncSQL_EXEC(mstrPGMID, mstrSQL) = True Then        'SQL実行
@@ -489,7 +487,6 @@ Public Class FrmKISETU_GET
             cmdSelect.Visible = False
             lblSelect.Visible = False
 
-            lngCNT = mDBTable.Rows.Count     'データ件数取得
             If mDBTable.Rows.Count = 0 Then
                 'データが見つかりません
                 MsgBox("対象データは見つかりませんでした")
@@ -569,8 +566,6 @@ Public Class FrmKISETU_GET
         dgvBody.Columns.Insert(1, TxtColNm)      'データグリッドに列を追加
 
         '選択ボタン項目　セット
-        BtnColSLCT = Nothing
-        BtnColSLCT = New DataGridViewButtonColumn
         BtnColSLCT.Width = 50
         BtnColSLCT.HeaderText = "選択"
 
@@ -617,8 +612,6 @@ Public Class FrmKISETU_GET
 
 
         '選択ボタン項目　セット
-        BtnColSLCT = Nothing
-        BtnColSLCT = New DataGridViewButtonColumn
         BtnColSLCT.Width = 50
         BtnColSLCT.HeaderText = "選択"
 
@@ -638,7 +631,6 @@ Public Class FrmKISETU_GET
     Private Function fncSQL_EXEC(ByVal strPROGID As String, ByVal strSQL As String) As Boolean
         'SQL処理実行
         Dim drdData As OracleClient.OracleDataReader = Nothing
-        Dim intCnt As Integer = 0             '汎用整数型
         '
         Try
             With mcmdMate

@@ -41,7 +41,7 @@ Public Class clsMySystem
         strSQL += " NVL(NM,  ' ')  AS NAME"
         strSQL += "  FROM   SNAME"
         ' The company here comes from gintIni会社, while the other queries use gintKAISYA.
-        strSQL += "  WHERE  KAISYA  =  " & CStr(gintIni会社)
+        strSQL += "  WHERE  KAISYA  =  " & gintIni会社
         strSQL += "   AND   MAIN  =  3 "
         strSQL += "   AND   SUB  =  " & gintKISETU
         ' False here covers both "no row" and "query failed".
@@ -114,7 +114,6 @@ Public Class clsMySystem
     Public Function fnc予算_get2() As Boolean
         Dim blnRet As Boolean
         Dim dt As DataTable
-        Dim FncName = "clsYOSAN"
         Dim strSQL As String = ""
         blnRet = False
 
@@ -215,9 +214,6 @@ Public Class clsMySystem
     Public Function fnc2SQL_DataTable_EXEC(ByVal strSQL As String, ByRef DBTable As DataTable) As Boolean
 
         Dim drdData As OracleDataReader
-        '
-        Dim TBC As New ArrayList    ' 作成するテーブル名のArrayList
-        Dim n As Integer = 0
 
         Try
             With mcmdMate

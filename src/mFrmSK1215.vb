@@ -362,24 +362,21 @@ Public Class mFrmSK1215
     ''' items raise an index error, and a non-numeric item in a numeric slot fails in CInt.
     ''' </summary>
     Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim wintI As Integer
 
-        wintI = intI
-
-        mudt項目Data(wintI).mstrName = strData(0)
-        mudt項目Data(wintI).mintLevel = CInt(strData(1))
-        mudt項目Data(wintI).mintTag = CInt(strData(2))
-        mudt項目Data(wintI).mintLine = CInt(strData(3))
-        mudt項目Data(wintI).mintPos1 = CInt(strData(4))
-        mudt項目Data(wintI).mintPos2 = CInt(strData(5))
-        mudt項目Data(wintI).mintPos3 = CInt(strData(6))
-        mudt項目Data(wintI).mintPos4 = CInt(strData(7))
-        mudt項目Data(wintI).mintIndex = CInt(strData(8))
-        mudt項目Data(wintI).mintTabStop = CInt(strData(9))
-        mudt項目Data(wintI).mintHome = CInt(strData(10))
-        mudt項目Data(wintI).mstrNewSet = strData(11)
-        mudt項目Data(wintI).mstrMemo1 = strData(12)
-        mudt項目Data(wintI).mstrMemo2 = strData(13)
+        mudt項目Data(intI).mstrName = strData(0)
+        mudt項目Data(intI).mintLevel = CInt(strData(1))
+        mudt項目Data(intI).mintTag = CInt(strData(2))
+        mudt項目Data(intI).mintLine = CInt(strData(3))
+        mudt項目Data(intI).mintPos1 = CInt(strData(4))
+        mudt項目Data(intI).mintPos2 = CInt(strData(5))
+        mudt項目Data(intI).mintPos3 = CInt(strData(6))
+        mudt項目Data(intI).mintPos4 = CInt(strData(7))
+        mudt項目Data(intI).mintIndex = CInt(strData(8))
+        mudt項目Data(intI).mintTabStop = CInt(strData(9))
+        mudt項目Data(intI).mintHome = CInt(strData(10))
+        mudt項目Data(intI).mstrNewSet = strData(11)
+        mudt項目Data(intI).mstrMemo1 = strData(12)
+        mudt項目Data(intI).mstrMemo2 = strData(13)
 
     End Sub
     Private Sub sub画面項目セット処理()
@@ -589,11 +586,8 @@ Public Class mFrmSK1215
         ElseIf e.KeyCode = Keys.Home Then
 
             Dim wintI As Integer
-            Dim wstrSql As String
 
             wintI = CInt(Me.ActiveControl.Tag)
-
-            wstrSql = Nothing
 
             If mudt項目Data(wintI).mintHome > 0 Then
                 Call subHome_Key_Down(wintI)
@@ -1107,7 +1101,7 @@ Public Class mFrmSK1215
                     Case 3
 
                         txtTENPO.Text = .mlngOutCD.ToString
-                        txtNM.Text = .mstrOutNM.ToString
+                        txtNM.Text = .mstrOutNM
 
                         txtTENPO.SelectAll()
                         txtTENPO.Focus()
@@ -1512,9 +1506,7 @@ Public Class mFrmSK1215
 
     Private Function fncYOSAN_Rec_Chk() As Boolean
 
-        Dim wblnRet As Boolean
-
-        wblnRet = gobjMySYSTM.fnc予算_get2()
+        Call gobjMySYSTM.fnc予算_get2()
 
         If 0 < gdecRec Then
 
@@ -1933,8 +1925,6 @@ Public Class mFrmSK1215
 
                 Case "URIAGE_YSO" '売上
 
-                    wdecWorkZEN = 0
-                    wdecPercent = 0
                     wdecWorkZEN = Val(.Item(wintRow, "URIAGE_ZEN").Value)
                     If fncPercent(wintRow, wstrCellKEY, wdecPercent) = True Then
                         If .Item(wintRow, "URIAGE").Value IsNot "" Then
@@ -1948,8 +1938,6 @@ Public Class mFrmSK1215
 
                 Case "SIIRE_YSO" '仕入
 
-                    wdecWorkZEN = 0
-                    wdecPercent = 0
                     wdecWorkZEN = Val(.Item(wintRow, "SIIRE_ZEN").Value)
                     If fncPercent(wintRow, wstrCellKEY, wdecPercent) = True Then
 
@@ -1962,8 +1950,6 @@ Public Class mFrmSK1215
 
                 Case "ARARI_YSO" '粗利
 
-                    wdecWorkZEN = 0
-                    wdecPercent = 0
                     wdecWorkZEN = Val(.Item(wintRow, "ARARI_ZEN").Value)
                     If fncPercent(wintRow, wstrCellKEY, wdecPercent) = True Then
 
@@ -1976,8 +1962,6 @@ Public Class mFrmSK1215
 
                 Case "ZAIKO_YSO"
 
-                    wdecWorkZEN = 0
-                    wdecPercent = 0
                     wdecWorkZEN = Val(.Item(wintRow, "ZAIKO_ZEN").Value)
                     If fncPercent(wintRow, wstrCellKEY, wdecPercent) = True Then
 
@@ -2728,7 +2712,6 @@ Public Class mFrmSK1215
 
     Private Sub subGetBUMON_NM()
         Dim wobjColumn() As DataColumn
-        Dim wstrORDERBY As String = ""
 
         wobjColumn = New DataColumn(0) {}
 
@@ -2755,7 +2738,6 @@ Public Class mFrmSK1215
     Private Sub subGetSIIRE_NM()
 
         Dim wobjColumn() As DataColumn
-        Dim wstrORDERBY As String = ""
 
         wobjColumn = New DataColumn(0) {}
 
@@ -2781,7 +2763,6 @@ Public Class mFrmSK1215
     Private Sub subGetTANTO_NM()
 
         Dim wobjColumn() As DataColumn
-        Dim wstrORDERBY As String = ""
 
         wobjColumn = New DataColumn(0) {}
 
@@ -3036,13 +3017,10 @@ Public Class mFrmSK1215
         Dim wintM As Integer
         Dim wintYYYYMM As Integer
 
-        wintS = 0
-
         gobjSYSTM.subシステム_Clear_All()
         gobjSYSTM.mudtSYSTM(0).mintKAISYA = gintIni会社
         gobjSYSTM.fncシステム_get()
 
-        wintS = gobjSYSTM.mudtSYSTM(0).mintSIME
         ' The month comes from txtYYYYMM, not from the intYMD argument, so the text box must hold
         ' a valid yyyy/MM when this runs.
         wintYYYYMM = txtYYYYMM.Text.Replace("/", "")
