@@ -2085,7 +2085,7 @@ Public Class mFrmSK1215
     ''' Sales feed table 1, purchases table 2, and stock is built by subZaiko2. subLastYear reads
     ''' the three tables in that order.
     ''' </summary>
-    Private Function subBumon_Yosan() As Boolean
+    Private Sub subBumon_Yosan()
 
         gFrm集計明細.WindowState = FormWindowState.Minimized
 
@@ -2095,7 +2095,7 @@ Public Class mFrmSK1215
 
         Call subZaiko2()
 
-    End Function
+    End Sub
 
     Private Sub subUriage()
 
@@ -2333,7 +2333,7 @@ Public Class mFrmSK1215
     End Sub
 
 
-    Private Function subSIIRE_Yosan() As Boolean
+    Private Sub subSIIRE_Yosan()
 
         gFrm集計明細.WindowState = FormWindowState.Minimized
 
@@ -2343,7 +2343,7 @@ Public Class mFrmSK1215
 
         Call subZaiko2()
 
-    End Function
+    End Sub
 
     Private Sub subUriage_SIIRE()
 
@@ -2512,7 +2512,7 @@ Public Class mFrmSK1215
     End Sub
 
 
-    Private Function subTANTO_Yosan() As Boolean
+    Private Sub subTANTO_Yosan()
 
         gFrm集計明細.WindowState = FormWindowState.Minimized
 
@@ -2522,7 +2522,7 @@ Public Class mFrmSK1215
 
         Call subZaiko2()
 
-    End Function
+    End Sub
 
     Private Sub subUriage_TANTO()
 
