@@ -1,4 +1,4 @@
-' Lookups and the F12 writes (issue: master and budget data classes).
+' Lookups and the F12 writes.
 Public Class BudgetTest
 
     Friend Shared ReadOnly gstrYMD As String = Today.ToString("yyyyMM") & "01"

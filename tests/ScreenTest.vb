@@ -1,4 +1,4 @@
-' Screen controls, grid layout and screen definition (issue: screen controls).
+' Screen controls, grid layout and screen definition.
 Public Class ScreenTest
 
     ''' <summary>The captions the key bar shows now.</summary>

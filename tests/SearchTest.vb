@@ -1,4 +1,4 @@
-' Search, aggregation and output forms; the season search (issue: search and output forms).
+' Search, aggregation and output forms; the season search.
 Public Class SearchTest
 
     ''' <summary>The form's list.</summary>

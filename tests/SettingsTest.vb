@@ -1,4 +1,4 @@
-' Settings dialog FrmSK1215_設定 (issue: settings dialog).
+' Settings dialog FrmSK1215_設定.
 Public Class SettingsTest
 
     <Fact>

@@ -1,4 +1,4 @@
-' Start and end (issue: database stand-in and the common object).
+' Start and end.
 Public Class StartEndTest
 
     <Fact>
